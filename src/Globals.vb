@@ -18,19 +18,10 @@ ByVal lpBuffer As String) As Integer
 ByVal lpPrefixString As String, _
 ByVal wUnique As Integer, _
 ByVal lpTempFileName As String) As Integer
-    Public Declare Function WritePrivateProfileString Lib "kernel32" Alias _
-             "WritePrivateProfileStringA" (ByVal lpApplicationName As String, _
-              ByVal lpKeyName As String, ByVal lpString As String, _
-              ByVal lplFileName As String) As Long
     Public Declare Function GetPrivateProfileInt Lib "kernel32" Alias _
              "GetPrivateProfileIntA" (ByVal lpApplicationName As String, _
               ByVal lpKeyName As String, ByVal nDefault As Short, _
               ByVal lpFileName As String) As Short
-    Public Declare Function GetPrivateProfileString Lib "kernel32" Alias _
-              "GetPrivateProfileStringA" (ByVal lpApplicationName As String, _
-             ByVal lpKeyName As String, ByVal lpDefault As String, _
-             ByVal lpReturnedString As String, ByVal nSize As Integer, _
-             ByVal lpFileName As String) As Integer
 
     Public SetupFilePath As String
     Public ReportFilePath As String
@@ -266,7 +257,7 @@ ByVal lpTempFileName As String) As Integer
         ' Temp is a 16-character buffer that the API fills. nSize 16 leaves room for at most 15
         ' characters plus the terminator. Zero means the key is missing or empty.
         If GetPrivateProfileString("Locations", "Curr", "", Temp, 16, IniPath) > 0 Then
-            LocationName = Trim(Temp) & Chr(34)
+            LocationName = Trim(Temp)
         Else
             LocationName = ""
         End If

@@ -12,6 +12,13 @@ Partial Public Class Reports
 
     End Sub
 
+    ''' <summary>
+    ''' Main is hidden on load, so it is shown again when the report closes.
+    ''' </summary>
+    Private Sub Reports_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Main.Show()
+    End Sub
+
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         Dim FileName As String
         ' Keeps the text before the first dot, so "Daily.rep" gives "Daily". ReportFileName must
