@@ -170,7 +170,7 @@ Namespace Global.FarPoint.Win.Spread
 
         Public Property Text() As String
             Get
-                Return CStr(GridCell.Value)
+                Return If(CStr(GridCell.Value), "")
             End Get
             Set(ByVal value As String)
                 GridCell.Value = value

@@ -5,7 +5,9 @@ Imports System.IO
 Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
 
     ''' <summary>
-    ''' Lists this machine's drives. Setting Drive to one that isn't listed throws.
+    ''' Lists this machine's drives. Setting Drive to one that isn't listed throws. A drive whose
+    ''' name is only a separator ("/") is left out: the forms append "\" to a drive, which would
+    ''' make it "//", a network path here.
     ''' </summary>
     Public Class DriveListBox
         Inherits ComboBox
@@ -13,7 +15,7 @@ Namespace Global.Microsoft.VisualBasic.Compatibility.VB6
         Public Sub New()
             DropDownStyle = ComboBoxStyle.DropDownList
             For Each d As DriveInfo In DriveInfo.GetDrives()
-                Items.Add(d.Name)
+                If d.Name <> System.IO.Path.DirectorySeparatorChar Then Items.Add(d.Name)
             Next
         End Sub
 
