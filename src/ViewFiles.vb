@@ -22,6 +22,8 @@ Public Class ViewFiles
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ReportFileName = FileListBox1.SelectedItem
         ReadFile(ReportFilePath & ReportFileName, ReportData)
+        ' A report still open is closed, so that the one picked is shown.
+        Reports.Close()
         Reports.Show()
     End Sub
 

@@ -38,9 +38,10 @@ Public Class ReportTests
         Run(Sub()
                 Dim main = StartMain()
                 SampleReport().Save(ReportFilePath & "DAIL_0703261405.RPT")
+                Call New ReportImage(US_UNITS).Save(ReportFilePath & "WEEK_0307261405.RPT")
                 main.Button4.PerformClick()
                 Dim files = Forms.ViewFiles
-                Assert.Equal({"DAIL_0703261405.RPT"}, files.FileListBox1.Items.Cast(Of String)())
+                Assert.Equal({"DAIL_0703261405.RPT", "WEEK_0307261405.RPT"}, files.FileListBox1.Items.Cast(Of String)())
                 Assert.False(files.Button1.Enabled)
                 files.FileListBox1.SelectedItem = "DAIL_0703261405.RPT"
                 files.Button1.PerformClick()
@@ -73,7 +74,11 @@ Public Class ReportTests
                 Assert.NotEqual(Color.Red, events.Cells(10, 0).BackColor)
                 Assert.Equal(13, events.RowCount)
 
-                report.Close()
+                ' Another report picked while this one is open replaces it.
+                files.FileListBox1.SelectedItem = "WEEK_0307261405.RPT"
+                files.Button1.PerformClick()
+                Assert.Equal("U.S. OZS", Forms.Reports.FpSpread1_Sheet1.Cells(4, 4).Text)
+                Forms.Reports.Close()
                 Assert.True(main.Visible)
             End Sub)
     End Sub
