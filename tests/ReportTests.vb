@@ -88,7 +88,6 @@ Public Class ReportTests
         NewAppFolder()
         Run(Sub()
                 StartMain().Button4.PerformClick()
-                ReportFilePath = AppPath & "\"
                 Dim report = ShowReport(SampleReport())
                 ReportFileName = "DAIL_0703261405.RPT"
                 report.Button5.PerformClick()
