@@ -366,17 +366,21 @@ nodir:
 
         ' destfile must hold at least as many bytes as the file. Only that many bytes are zeroed
         ' and filled, and anything beyond them is left as it was.
-        For i = 0 To (fs.Length - 1)
-            destfile(i) = 0
-        Next
+        Try
+            For i = 0 To (fs.Length - 1)
+                destfile(i) = 0
+            Next
 
-        fs.Position = 0
-        ' Holds the last index read, not the count. A 384-byte file gives 383.
-        ReadFileLenght = CUInt(fs.Length - 1)
-        For i = 0 To (fs.Length - 1)
-            destfile(i) = bitReader.ReadByte
-        Next
-        bitReader.Close()
+            fs.Position = 0
+            ' Holds the last index read, not the count. A 384-byte file gives 383.
+            ReadFileLenght = CUInt(fs.Length - 1)
+            For i = 0 To (fs.Length - 1)
+                destfile(i) = bitReader.ReadByte
+            Next
+        Finally
+            ' Closed on an error too, so the file is not left locked.
+            bitReader.Close()
+        End Try
     End Sub
     Public Sub WriteFile(ByRef filename As String)
         ' Writes all 384 bytes of SetupData and replaces any existing file.

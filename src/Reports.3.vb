@@ -263,7 +263,7 @@ Partial Public Class Reports
                     ' For example, 500 counts times a factor of 2000 gives 1,000,000, which shows
                     ' as "1.00 lit" in metric. In ounce mode the product is divided by 29574
                     ' instead.
-                    VolConvert = CDbl(TotalVolPosn * TotalVolTemp)
+                    VolConvert = CDbl(TotalVolPosn) * TotalVolTemp
                     If VolumeUnits = 1 Then
                         VolConvert = CDbl(VolConvert / 1000000)
                         FpSpread1_Sheet3.Cells(row, 6).Text = CStr(Format(VolConvert, "0.00") & " " & CType("lit", String))

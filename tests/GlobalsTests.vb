@@ -62,6 +62,11 @@ Public Class GlobalsTests
         Assert.Equal(SetupData, dest.Take(384).ToArray())
         ' Bytes past the file are left as they were.
         Assert.Equal(7, CInt(dest(384)))
+
+        ' A file longer than the array fails, and is closed all the same, so it can be written.
+        Dim small(99) As Byte
+        Assert.Throws(Of IndexOutOfRangeException)(Sub() ReadFile(name, small))
+        WriteFile(name)
     End Sub
 
     <Fact>
