@@ -125,7 +125,7 @@ ByVal lpTempFileName As String) As Integer
     ''' </summary>
     Public ReportData(2000000) As Byte
 
-    Public ReadFileLenght As UInteger
+    Public ReadFileLastIndex As UInteger
 
     'general data
     Public Const systemtype = 0 ' byte
@@ -373,7 +373,7 @@ nodir:
 
             fs.Position = 0
             ' Holds the last index read, not the count. A 384-byte file gives 383.
-            ReadFileLenght = CUInt(fs.Length - 1)
+            ReadFileLastIndex = CUInt(fs.Length - 1)
             For i = 0 To (fs.Length - 1)
                 destfile(i) = bitReader.ReadByte
             Next

@@ -17,7 +17,7 @@ Partial Public Class Reports
         Dim Results(61) As String
         Dim row, day, result As UInteger
         Dim VolumeUnits As UInteger
-        Dim Temper As Double
+        Dim ModelNumber As Double
         Dim SchedNo As UInteger
         Dim EventNo As UInteger
         Dim SourceFlow As UInteger
@@ -36,12 +36,12 @@ Partial Public Class Reports
         ' Any runtime error from here on sets ReportError and resumes at the next statement, so
         ' one unreadable field leaves that cell unchanged and the rest of the report is still
         ' filled. Callers have to check ReportError to know whether the sheets are complete.
-        On Error GoTo Errorler
+        On Error GoTo errhandle
 
         ' Val returns 0 for text that does not start with a number. Such text falls into the
         ' smaller event-table offset chosen below.
         TempModelStr = CStr(Globals.BuildReportStr(2, 4))
-        Temper = Val(TempModelStr)
+        ModelNumber = Val(TempModelStr)
 
         FpSpread1.TabStrip(0).BackColor = Color.Green
         FpSpread1.TabStrip(0).ForeColor = Color.Black
@@ -221,7 +221,7 @@ Partial Public Class Reports
         row = 8
         ' Event records start at offset 512 when the value read from offset 2 is above 1, and at
         ' 384 otherwise.
-        If Temper > 1 Then
+        If ModelNumber > 1 Then
             index = 512
         Else
             index = 384
@@ -229,7 +229,7 @@ Partial Public Class Reports
         ' Each event is a 32-byte record starting at x. Byte 0 is the event code. A date and time
         ' sit at +1 and +4, and a second date and time at +6 and +9. Three-byte counts sit at +11
         ' and +14, three-byte readings at +17 and +20, and two-byte readings at +23 and +25.
-        For x = index To Globals.ReadFileLenght Step 32
+        For x = index To Globals.ReadFileLastIndex Step 32
             EventNo = Globals.ReadReportByte(x)
             ' The low two bits give the schedule and the rest gives the event kind. For example,
             ' 34 And 3 = 2 means schedule 2, and 34 - 2 = 32 falls in the low-level-alarm group.
@@ -450,7 +450,7 @@ Partial Public Class Reports
 
         Exit Sub
 
-Errorler:
+errhandle:
         ReportError = True
         Resume Next
     End Sub

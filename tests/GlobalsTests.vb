@@ -58,7 +58,7 @@ Public Class GlobalsTests
             dest(i) = 7
         Next
         ReadFile(name, dest)
-        Assert.Equal(383UI, ReadFileLenght)
+        Assert.Equal(383UI, ReadFileLastIndex)
         Assert.Equal(SetupData, dest.Take(384).ToArray())
         ' Bytes past the file are left as they were.
         Assert.Equal(7, CInt(dest(384)))
