@@ -52,7 +52,7 @@ Partial Public Class Reports
 
         ' A value of 1 at byte 194 selects litres and °C for every volume and temperature below.
         ' Any other value selects ounces, gallons and °F.
-        If Globals.ReadReportByte(194) = 1 Then
+        If Globals.ReadReportByte(unitsaddress) = METRIC_UNITS Then
             VolumeUnits = 1
         Else
             VolumeUnits = 0
@@ -105,7 +105,7 @@ Partial Public Class Reports
 
 
         FpSpread1_Sheet1.Cells(3, 4).Text = CStr(Globals.ReadReportByte(193))
-        If Globals.ReadReportByte(194) = 1 Then
+        If Globals.ReadReportByte(unitsaddress) = METRIC_UNITS Then
             FpSpread1_Sheet1.Cells(4, 4).Text = "Metric"
         Else
             FpSpread1_Sheet1.Cells(4, 4).Text = "U.S. OZS"
@@ -224,12 +224,12 @@ Partial Public Class Reports
         If ModelNumber > 1 Then
             index = 512
         Else
-            index = 384
+            index = tsstartaddress
         End If
         ' Each event is a 32-byte record starting at x. Byte 0 is the event code. A date and time
         ' sit at +1 and +4, and a second date and time at +6 and +9. Three-byte counts sit at +11
         ' and +14, three-byte readings at +17 and +20, and two-byte readings at +23 and +25.
-        For x = index To Globals.ReadFileLastIndex Step 32
+        For x = index To Globals.ReadFileLastIndex Step tsflashsize
             EventNo = Globals.ReadReportByte(x)
             ' The low two bits give the schedule and the rest gives the event kind. For example,
             ' 34 And 3 = 2 means schedule 2, and 34 - 2 = 32 falls in the low-level-alarm group.

@@ -21,7 +21,7 @@ Public Class SdcardReportFiles
         Button1.Enabled = False
         ' Mode 2 lists the local setup folder; other modes list the drive, set when the drive
         ' changes.
-        If SDCardFileMode = 2 Then
+        If SDCardFileMode = SetupToSDCard Then
             Me.Text = "Copy Setup to USB Drive"
             FileListBox1.Path = SetupFilePath & "\"
         Else
@@ -40,7 +40,7 @@ errhandle:
 
     Private Sub DriveListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DriveListBox1.SelectedIndexChanged
         ' In mode 2 the file list keeps showing the setup folder whatever drive is picked.
-        If SDCardFileMode = 0 Or SDCardFileMode = 1 Then
+        If SDCardFileMode = ReportFromSDCard Or SDCardFileMode = SetupFromSDCard Then
             FileListBox1.Path = DriveListBox1.Drive & IIf(InStr(DriveListBox1.Drive, "\\") > 0, "", "\")
         End If
 
@@ -59,7 +59,7 @@ errhandle:
             MsgBox(PathName)
             Exit Sub
         End If
-        If SDCardFileMode = 2 Then
+        If SDCardFileMode = SetupToSDCard Then
             CopyFile((SetupFilePath & "\") & FileListBox1.SelectedItem, DriveListBox1.Drive & IIf(InStr(DriveListBox1.Drive, "\\") > 0, "", "\") & FileListBox1.SelectedItem, UIOpts, UICancelopts)
             SelectReportStatusLabel.Text = "File Copied"
         Else
