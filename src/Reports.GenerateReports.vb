@@ -126,9 +126,9 @@ Partial Public Class Reports
         FpSpread1_Sheet1.Cells(10, 1).Text = CStr(IIf(Globals.ReadReportByte(230) = 0, "Time", "Flow Meter"))
         FpSpread1_Sheet1.Cells(10, 4).Text = CStr(IIf(Globals.ReadReportByte(231) = 0, "Time", "Flow Meter"))
         FpSpread1_Sheet1.Cells(10, 7).Text = CStr(IIf(Globals.ReadReportByte(232) = 0, "Time", "Flow Meter"))
-        FpSpread1_Sheet1.Cells(11, 1).Text = CType(Globals.ReadReportByte(189) & "%", String)
-        FpSpread1_Sheet1.Cells(11, 4).Text = CType(Globals.ReadReportByte(190) & "%", String)
-        FpSpread1_Sheet1.Cells(11, 7).Text = CType(Globals.ReadReportByte(191) & "%", String)
+        FpSpread1_Sheet1.Cells(11, 1).Text = Globals.ReadReportByte(189) & "%"
+        FpSpread1_Sheet1.Cells(11, 4).Text = Globals.ReadReportByte(190) & "%"
+        FpSpread1_Sheet1.Cells(11, 7).Text = Globals.ReadReportByte(191) & "%"
         index = Globals.ReadReportByte(312)
         ' Source 0 shows "None". Source n reads its name at 80 + (n - 1) * 16, so source 2 reads
         ' offset 96.
@@ -138,68 +138,68 @@ Partial Public Class Reports
         index = Globals.ReadReportByte(314)
         FpSpread1_Sheet1.Cells(12, 7).Text = CStr(IIf(index = 0, "None", Globals.BuildReportStr(80 + (((index - 1) * 16)), 12)))
         ' Temperatures are stored in tenths, so 235 shows as "23.5 °C" in metric.
-        FpSpread1_Sheet1.Cells(13, 1).Text = CStr(Format(Globals.ReadReportDoubleByte(300) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-        FpSpread1_Sheet1.Cells(13, 4).Text = CStr(Format(Globals.ReadReportDoubleByte(302) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-        FpSpread1_Sheet1.Cells(13, 7).Text = CStr(Format(Globals.ReadReportDoubleByte(304) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-        FpSpread1_Sheet1.Cells(14, 1).Text = CStr(Format(Globals.ReadReportDoubleByte(306) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-        FpSpread1_Sheet1.Cells(14, 4).Text = CStr(Format(Globals.ReadReportDoubleByte(308) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-        FpSpread1_Sheet1.Cells(14, 7).Text = CStr(Format(Globals.ReadReportDoubleByte(310) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
+        FpSpread1_Sheet1.Cells(13, 1).Text = Format(Globals.ReadReportDoubleByte(300) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+        FpSpread1_Sheet1.Cells(13, 4).Text = Format(Globals.ReadReportDoubleByte(302) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+        FpSpread1_Sheet1.Cells(13, 7).Text = Format(Globals.ReadReportDoubleByte(304) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+        FpSpread1_Sheet1.Cells(14, 1).Text = Format(Globals.ReadReportDoubleByte(306) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+        FpSpread1_Sheet1.Cells(14, 4).Text = Format(Globals.ReadReportDoubleByte(308) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+        FpSpread1_Sheet1.Cells(14, 7).Text = Format(Globals.ReadReportDoubleByte(310) / 10, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
 
-        FpSpread1_Sheet1.Cells(17, 1).Text = CType(Globals.ReadReportDoubleByte(236) & " secs", String)
-        FpSpread1_Sheet1.Cells(17, 4).Text = CType(Globals.ReadReportDoubleByte(238) & " secs", String)
-        FpSpread1_Sheet1.Cells(17, 7).Text = CType(Globals.ReadReportDoubleByte(240) & " secs", String)
+        FpSpread1_Sheet1.Cells(17, 1).Text = Globals.ReadReportDoubleByte(236) & " secs"
+        FpSpread1_Sheet1.Cells(17, 4).Text = Globals.ReadReportDoubleByte(238) & " secs"
+        FpSpread1_Sheet1.Cells(17, 7).Text = Globals.ReadReportDoubleByte(240) & " secs"
 
         ' Metric volumes are in hundredths of a litre and ounce volumes are in tenths. For
         ' example, 1234 shows as "12.34 lit" or "123.4 ozs".
         FpSpread1_Sheet1.Cells(20, 1).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(242) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(242) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(20, 4).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(245) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(245) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(20, 7).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(248) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(248) / 10), "0.0") & " ozs"))
-        FpSpread1_Sheet1.Cells(21, 1).Text = CType(Globals.ReadReportByte(251) & " secs", String)
-        FpSpread1_Sheet1.Cells(21, 4).Text = CType(Globals.ReadReportByte(252) & " secs", String)
-        FpSpread1_Sheet1.Cells(21, 7).Text = CType(Globals.ReadReportByte(253) & " secs", String)
-        FpSpread1_Sheet1.Cells(22, 1).Text = CType(Globals.ReadReportByte(233) & " mins", String)
-        FpSpread1_Sheet1.Cells(22, 4).Text = CType(Globals.ReadReportByte(234) & " mins", String)
-        FpSpread1_Sheet1.Cells(22, 7).Text = CType(Globals.ReadReportByte(235) & " mins", String)
+        FpSpread1_Sheet1.Cells(21, 1).Text = Globals.ReadReportByte(251) & " secs"
+        FpSpread1_Sheet1.Cells(21, 4).Text = Globals.ReadReportByte(252) & " secs"
+        FpSpread1_Sheet1.Cells(21, 7).Text = Globals.ReadReportByte(253) & " secs"
+        FpSpread1_Sheet1.Cells(22, 1).Text = Globals.ReadReportByte(233) & " mins"
+        FpSpread1_Sheet1.Cells(22, 4).Text = Globals.ReadReportByte(234) & " mins"
+        FpSpread1_Sheet1.Cells(22, 7).Text = Globals.ReadReportByte(235) & " mins"
 
         FpSpread1_Sheet1.Cells(25, 1).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(260) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(260) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(25, 4).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(263) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(263) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(25, 7).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(266) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(266) / 10), "0.0") & " ozs"))
-        FpSpread1_Sheet1.Cells(26, 1).Text = CType(Globals.ReadReportDoubleByte(254) & " mins", String)
-        FpSpread1_Sheet1.Cells(26, 4).Text = CType(Globals.ReadReportDoubleByte(256) & " mins", String)
-        FpSpread1_Sheet1.Cells(26, 7).Text = CType(Globals.ReadReportDoubleByte(258) & " mins", String)
+        FpSpread1_Sheet1.Cells(26, 1).Text = Globals.ReadReportDoubleByte(254) & " mins"
+        FpSpread1_Sheet1.Cells(26, 4).Text = Globals.ReadReportDoubleByte(256) & " mins"
+        FpSpread1_Sheet1.Cells(26, 7).Text = Globals.ReadReportDoubleByte(258) & " mins"
 
         FpSpread1_Sheet1.Cells(27, 1).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(269) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(269) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(27, 4).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(272) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(272) / 10), "0.0") & " ozs"))
         FpSpread1_Sheet1.Cells(27, 7).Text = CStr(IIf(VolumeUnits = 1, Format(Globals.ReadReportthreeBytes(275) / 100, "0.00") & " lit", Format((Globals.ReadReportthreeBytes(275) / 10), "0.0") & " ozs"))
-        FpSpread1_Sheet1.Cells(28, 1).Text = CType(Globals.ReadReportDoubleByte(345) & " mins", String)
-        FpSpread1_Sheet1.Cells(28, 4).Text = CType(Globals.ReadReportDoubleByte(347) & " mins", String)
-        FpSpread1_Sheet1.Cells(28, 7).Text = CType(Globals.ReadReportDoubleByte(349) & " mins", String)
+        FpSpread1_Sheet1.Cells(28, 1).Text = Globals.ReadReportDoubleByte(345) & " mins"
+        FpSpread1_Sheet1.Cells(28, 4).Text = Globals.ReadReportDoubleByte(347) & " mins"
+        FpSpread1_Sheet1.Cells(28, 7).Text = Globals.ReadReportDoubleByte(349) & " mins"
 
         ' The stored value is in thousandths, so 2500 shows as "2.500" followed by the suffix for
         ' that schedule's source.
-        FpSpread1_Sheet1.Cells(31, 1).Text = CStr(Format(Globals.ReadReportthreeBytes(278) / 1000, "0.000") & NumString(Globals.ReadReportByte(312)))
-        FpSpread1_Sheet1.Cells(31, 4).Text = CStr(Format(Globals.ReadReportthreeBytes(281) / 1000, "0.000") & NumString(Globals.ReadReportByte(313)))
-        FpSpread1_Sheet1.Cells(31, 7).Text = CStr(Format(Globals.ReadReportthreeBytes(284) / 1000, "0.000") & NumString(Globals.ReadReportByte(314)))
+        FpSpread1_Sheet1.Cells(31, 1).Text = Format(Globals.ReadReportthreeBytes(278) / 1000, "0.000") & NumString(Globals.ReadReportByte(312))
+        FpSpread1_Sheet1.Cells(31, 4).Text = Format(Globals.ReadReportthreeBytes(281) / 1000, "0.000") & NumString(Globals.ReadReportByte(313))
+        FpSpread1_Sheet1.Cells(31, 7).Text = Format(Globals.ReadReportthreeBytes(284) / 1000, "0.000") & NumString(Globals.ReadReportByte(314))
         FpSpread1_Sheet1.Cells(32, 1).Text = CStr(IIf(Globals.ReadReportByte(315) = 0, "Rising", "Falling"))
         FpSpread1_Sheet1.Cells(32, 4).Text = CStr(IIf(Globals.ReadReportByte(316) = 0, "Rising", "Falling"))
         FpSpread1_Sheet1.Cells(32, 7).Text = CStr(IIf(Globals.ReadReportByte(317) = 0, "Rising", "Falling"))
 
-        FpSpread1_Sheet1.Cells(33, 1).Text = CType(Globals.ReadReportDoubleByte(288) & " secs", String)
-        FpSpread1_Sheet1.Cells(33, 4).Text = CType(Globals.ReadReportDoubleByte(290) & " secs", String)
-        FpSpread1_Sheet1.Cells(33, 7).Text = CType(Globals.ReadReportDoubleByte(292) & " secs", String)
+        FpSpread1_Sheet1.Cells(33, 1).Text = Globals.ReadReportDoubleByte(288) & " secs"
+        FpSpread1_Sheet1.Cells(33, 4).Text = Globals.ReadReportDoubleByte(290) & " secs"
+        FpSpread1_Sheet1.Cells(33, 7).Text = Globals.ReadReportDoubleByte(292) & " secs"
         FpSpread1_Sheet1.Cells(34, 1).Text = CStr(IIf(Globals.ReadReportByte(294) = 0, "On", "Off"))
         FpSpread1_Sheet1.Cells(34, 4).Text = CStr(IIf(Globals.ReadReportByte(295) = 0, "On", "Off"))
         FpSpread1_Sheet1.Cells(34, 7).Text = CStr(IIf(Globals.ReadReportByte(296) = 0, "On", "Off"))
 
-        FpSpread1_Sheet1.Cells(35, 1).Text = CType(Globals.ReadReportByte(297) & "%", String)
-        FpSpread1_Sheet1.Cells(35, 4).Text = CType(Globals.ReadReportByte(298) & "%", String)
-        FpSpread1_Sheet1.Cells(35, 7).Text = CType(Globals.ReadReportByte(299) & "%", String)
-        FpSpread1_Sheet1.Cells(36, 1).Text = CType(Globals.ReadReportByte(339) & " secs", String)
-        FpSpread1_Sheet1.Cells(36, 4).Text = CType(Globals.ReadReportByte(340) & " secs", String)
-        FpSpread1_Sheet1.Cells(36, 7).Text = CType(Globals.ReadReportByte(341) & " secs", String)
-        FpSpread1_Sheet1.Cells(37, 1).Text = CType(Globals.ReadReportByte(342) & " secs", String)
-        FpSpread1_Sheet1.Cells(37, 4).Text = CType(Globals.ReadReportByte(343) & " secs", String)
-        FpSpread1_Sheet1.Cells(37, 7).Text = CType(Globals.ReadReportByte(344) & " secs", String)
+        FpSpread1_Sheet1.Cells(35, 1).Text = Globals.ReadReportByte(297) & "%"
+        FpSpread1_Sheet1.Cells(35, 4).Text = Globals.ReadReportByte(298) & "%"
+        FpSpread1_Sheet1.Cells(35, 7).Text = Globals.ReadReportByte(299) & "%"
+        FpSpread1_Sheet1.Cells(36, 1).Text = Globals.ReadReportByte(339) & " secs"
+        FpSpread1_Sheet1.Cells(36, 4).Text = Globals.ReadReportByte(340) & " secs"
+        FpSpread1_Sheet1.Cells(36, 7).Text = Globals.ReadReportByte(341) & " secs"
+        FpSpread1_Sheet1.Cells(37, 1).Text = Globals.ReadReportByte(342) & " secs"
+        FpSpread1_Sheet1.Cells(37, 4).Text = Globals.ReadReportByte(343) & " secs"
+        FpSpread1_Sheet1.Cells(37, 7).Text = Globals.ReadReportByte(344) & " secs"
 
 
         FpSpread1_Sheet1.Cells(8, 10).Text = CStr(Globals.BuildReportStr(80, 12))
@@ -265,11 +265,11 @@ Partial Public Class Reports
                     ' instead.
                     VolConvert = CDbl(TotalVolPosn) * TotalVolTemp
                     If VolumeUnits = 1 Then
-                        VolConvert = CDbl(VolConvert / 1000000)
-                        FpSpread1_Sheet3.Cells(row, 6).Text = CStr(Format(VolConvert, "0.00") & " " & CType("lit", String))
+                        VolConvert = VolConvert / 1000000
+                        FpSpread1_Sheet3.Cells(row, 6).Text = Format(VolConvert, "0.00") & " lit"
                     Else
-                        VolConvert = CDbl(VolConvert / 29574)
-                        FpSpread1_Sheet3.Cells(row, 6).Text = CStr(Format(VolConvert, "0.0") & " " & CType("ozs", String))
+                        VolConvert = VolConvert / 29574
+                        FpSpread1_Sheet3.Cells(row, 6).Text = Format(VolConvert, "0.0") & " ozs"
                     End If
                     ' TotalVol and TotalSchedNo are indexed by schedule 1-3, and index 0 stays 0.
                     ' The total is added even when the event's first date is the empty sentinel
@@ -373,10 +373,10 @@ Partial Public Class Reports
                 Else
                     FpSpread1_Sheet3.Cells(row, 7).Text = ""
                 End If
-                VolConvert = CDbl(CDbl(TotalVolPosn) / 1000)
-                FpSpread1_Sheet3.Cells(row, 8).Text = CStr(Format(VolConvert, "0.000") & NumString(SourceFlow))
-                VolConvert = CDbl(CDbl(TotalVolTemp) / 1000)
-                FpSpread1_Sheet3.Cells(row, 9).Text = CStr(Format(VolConvert, "0.000") & NumString(SourceFlow))
+                VolConvert = TotalVolPosn / 1000
+                FpSpread1_Sheet3.Cells(row, 8).Text = Format(VolConvert, "0.000") & NumString(SourceFlow)
+                VolConvert = TotalVolTemp / 1000
+                FpSpread1_Sheet3.Cells(row, 9).Text = Format(VolConvert, "0.000") & NumString(SourceFlow)
             End If
             TotalVolPosn = CUInt(Globals.ReadReportDoubleByte(x + 23))
             TotalVolTemp = CUInt(Globals.ReadReportDoubleByte(x + 25))
@@ -384,10 +384,10 @@ Partial Public Class Reports
             ' columns blank.
             If TotalVolPosn = 65535 Or ((TotalVolPosn = 0) And (TotalVolTemp = 0)) Then
             Else
-                VolConvert = CDbl(CDbl(TotalVolPosn) / 10)
-                FpSpread1_Sheet3.Cells(row, 10).Text = CStr(Format(VolConvert, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
-                VolConvert = CDbl(CDbl(TotalVolTemp) / 10)
-                FpSpread1_Sheet3.Cells(row, 11).Text = CStr(Format(VolConvert, "0.0") & IIf(VolumeUnits = 1, " °C", " °F"))
+                VolConvert = TotalVolPosn / 10
+                FpSpread1_Sheet3.Cells(row, 10).Text = Format(VolConvert, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
+                VolConvert = TotalVolTemp / 10
+                FpSpread1_Sheet3.Cells(row, 11).Text = Format(VolConvert, "0.0") & IIf(VolumeUnits = 1, " °C", " °F")
             End If
             row = row + 1
         Next x
@@ -401,15 +401,15 @@ Partial Public Class Reports
         FpSpread1_Sheet2.Cells(10, 4).Text = Format(TotalSchedNo(2), "0")
         FpSpread1_Sheet2.Cells(10, 7).Text = Format(TotalSchedNo(3), "0")
         If VolumeUnits = 1 Then
-            FpSpread1_Sheet2.Cells(10, 2).Text = CStr(Format(TotalVol(1), "0.00") & " lit")
-            FpSpread1_Sheet2.Cells(10, 5).Text = CStr(Format(TotalVol(2), "0.00") & " lit")
-            FpSpread1_Sheet2.Cells(10, 8).Text = CStr(Format(TotalVol(3), "0.00") & " lit")
+            FpSpread1_Sheet2.Cells(10, 2).Text = Format(TotalVol(1), "0.00") & " lit"
+            FpSpread1_Sheet2.Cells(10, 5).Text = Format(TotalVol(2), "0.00") & " lit"
+            FpSpread1_Sheet2.Cells(10, 8).Text = Format(TotalVol(3), "0.00") & " lit"
         Else
             ' Ounce totals are shown in US gallons at 128 ounces each, so 256 ozs shows as "2.0
             ' gal".
-            FpSpread1_Sheet2.Cells(10, 2).Text = CStr(Format(TotalVol(1) / 128, "0.0") & " gal")
-            FpSpread1_Sheet2.Cells(10, 5).Text = CStr(Format(TotalVol(2) / 128, "0.0") & " gal")
-            FpSpread1_Sheet2.Cells(10, 8).Text = CStr(Format(TotalVol(3) / 128, "0.0") & " gal")
+            FpSpread1_Sheet2.Cells(10, 2).Text = Format(TotalVol(1) / 128, "0.0") & " gal"
+            FpSpread1_Sheet2.Cells(10, 5).Text = Format(TotalVol(2) / 128, "0.0") & " gal"
+            FpSpread1_Sheet2.Cells(10, 8).Text = Format(TotalVol(3) / 128, "0.0") & " gal"
         End If
         ' Day slot d goes to Sheet2 row d - 1 in columns 11-14.
         For day = 1 To 60
@@ -436,10 +436,10 @@ Partial Public Class Reports
                 If day = 1 Then
                     FpSpread1_Sheet2.Cells(day - 1, 11).Text = Format(Now, "M/dd/yyyy")
                 Else
-                    Temp = CStr(FpSpread1_Sheet2.Cells(day - 2, 11).Text)
+                    Temp = FpSpread1_Sheet2.Cells(day - 2, 11).Text
                     ' CType parses the text of the row above using the current culture, so that
                     ' text must be readable as a date in it.
-                    FpSpread1_Sheet2.Cells(day - 1, 11).Text = CStr(DateAdd(DateInterval.Day, CDbl(1), CType(Temp, Date)))
+                    FpSpread1_Sheet2.Cells(day - 1, 11).Text = CStr(DateAdd(DateInterval.Day, 1, CType(Temp, Date)))
                 End If
                 FpSpread1_Sheet2.Cells(day - 1, 12).Text = ""
                 FpSpread1_Sheet2.Cells(day - 1, 13).Text = ""
