@@ -496,7 +496,7 @@ nodir:
         ' DriveFormat is only read once the drive is ready. Callers get either "type,format", such
         ' as "Removable,FAT32", or the literal "Drive not ready".
         If di.IsReady = True Then
-            ret = di.DriveType.ToString & "," & di.DriveFormat.ToString
+            ret = di.DriveType.ToString & "," & di.DriveFormat
         Else
             ret = "Drive not ready"
         End If

@@ -90,15 +90,12 @@ errhandle:
     End Sub
 
     Public Function ConvertReportFileName(ByVal source As String, ByVal filename As String)  'returns file name built from date-time in report header
-        Dim dt As String = source & filename
-        ReadFile(dt, ReportData)
+        ReadFile(source & filename, ReportData)
         Dim rdate As String = ReportDatetoString(16)
         Dim rtime As String = ReportTimetoString(19)
         ' Name keeps the first four characters, then date characters 1-2, 4-5, 9-10 and time
         ' characters 1-2, 4-5.
-        Dim cname As String = Mid(filename, 1, 4) & "_" & Mid(rdate, 1, 2) & Mid(rdate, 4, 2) & Mid(rdate, 9, 2) & Mid(rtime, 1, 2) & Mid(rtime, 4, 2) & ".RPT"
-
-        Return cname
+        Return Mid(filename, 1, 4) & "_" & Mid(rdate, 1, 2) & Mid(rdate, 4, 2) & Mid(rdate, 9, 2) & Mid(rtime, 1, 2) & Mid(rtime, 4, 2) & ".RPT"
     End Function
 
 
