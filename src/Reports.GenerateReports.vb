@@ -57,19 +57,19 @@ Partial Public Class Reports
         Else
             VolumeUnits = 0
         End If
-        Temp = CStr(Globals.ReportDatetoString(16))
-        Temp2 = CStr(Globals.ReportTimetoString(19))
+        Temp = CStr(Globals.ReportDatetoString(monthaddress))
+        Temp2 = CStr(Globals.ReportTimetoString(hoursaddress))
         FpSpread1_Sheet1.Cells(1, 3).Text = Temp & " " & Temp2
         FpSpread1_Sheet2.Cells(1, 3).Text = Temp & " " & Temp2
         FpSpread1_Sheet3.Cells(1, 3).Text = Temp & " " & Temp2
 
-        Temp = CStr(Globals.ReportDatetoString(21))
+        Temp = CStr(Globals.ReportDatetoString(rdstmonthaddress))
         FpSpread1_Sheet1.Cells(1, 4).Text = Temp
         FpSpread1_Sheet2.Cells(1, 4).Text = Temp
         ' On Sheet3 these header dates sit one column further right than on the other two sheets.
         FpSpread1_Sheet3.Cells(1, 5).Text = Temp
 
-        Temp = CStr(Globals.ReportDatetoString(24))
+        Temp = CStr(Globals.ReportDatetoString(rdendmonthaddress))
         FpSpread1_Sheet1.Cells(1, 5).Text = Temp
         FpSpread1_Sheet2.Cells(1, 5).Text = Temp
         FpSpread1_Sheet3.Cells(1, 6).Text = Temp

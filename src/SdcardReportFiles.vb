@@ -91,8 +91,8 @@ errhandle:
 
     Public Function ConvertReportFileName(ByVal source As String, ByVal filename As String)  'returns file name built from date-time in report header
         ReadFile(source & filename, ReportData)
-        Dim rdate As String = ReportDatetoString(16)
-        Dim rtime As String = ReportTimetoString(19)
+        Dim rdate As String = ReportDatetoString(monthaddress)
+        Dim rtime As String = ReportTimetoString(hoursaddress)
         ' Name keeps the first four characters, then date characters 1-2, 4-5, 9-10 and time
         ' characters 1-2, 4-5.
         Return Mid(filename, 1, 4) & "_" & Mid(rdate, 1, 2) & Mid(rdate, 4, 2) & Mid(rdate, 9, 2) & Mid(rtime, 1, 2) & Mid(rtime, 4, 2) & ".RPT"
